@@ -67,6 +67,35 @@ Public Class ProgramTests
         Return Path.GetFullPath(name)
     End Function
 
+    ''' <summary>What the Load Model handler sets once a file is chosen.</summary>
+    Private Shared Function LoadModelFrom(ByVal file As String) As Action
+        Return Sub()
+                   ModelPath = file
+                   LoadModel = True
+               End Sub
+    End Function
+
+    Private Shared Function Chunk(ByVal id As UShort, ByVal ParamArray parts()() As Byte) As Byte()
+        Dim body = parts.SelectMany(Function(part) part).ToArray()
+        Return BitConverter.GetBytes(id).Concat(BitConverter.GetBytes(body.Length + 6)).Concat(body).ToArray()
+    End Function
+
+    ''' <summary>A .3ds object of one triangle, whose face counts from its own first vertex.</summary>
+    Private Shared Function Triangle(ByVal name As String) As Byte()
+        Dim points = New Single() {0, 0, 0, 1, 0, 0, 0, 1, 0}.SelectMany(Function(value) BitConverter.GetBytes(value)).ToArray()
+        Return Chunk(&H4000, Text.Encoding.ASCII.GetBytes(name & vbNullChar), Chunk(&H4100,
+                     Chunk(&H4110, BitConverter.GetBytes(3US), points),
+                     Chunk(&H4120, New Byte() {1, 0, 0, 0, 1, 0, 2, 0, 0, 0})))
+    End Function
+
+    ''' <summary>
+    ''' Sends real input through the X server with xdotool, as a person would. With no window
+    ''' manager, keys go to the window under the pointer.
+    ''' </summary>
+    Private Shared Function Input(ByVal xdotool As String) As Action
+        Return Sub() Process.Start("xdotool", xdotool).WaitForExit()
+    End Function
+
     Private Shared Function Pixels(ByVal file As String) As Integer()
         Using stream As New FileStream(file, FileMode.Open), image As New Bitmap(stream)
             Return (From y In Enumerable.Range(0, image.Height) From x In Enumerable.Range(0, image.Width) Select image.GetPixel(x, y).ToArgb()).ToArray()
@@ -120,5 +149,72 @@ Public Class ProgramTests
         Dim dds = Path.GetFullPath("saved.dds"), again = Path.GetFullPath("again.png")
         RunProgram(ImportTexture(png), SaveAs(dds), ImportTexture(dds), SaveAs(again))
         Assert.Equal(Pixels(png), Pixels(again))
+    End Sub
+
+    <Fact>
+    Public Sub LoadModelReplacesTheGeometryKeepsTheTextureAndResetsThePose()
+        Dim model = Path.GetFullPath("two.3ds")
+        File.WriteAllBytes(model, Chunk(&H4D4D, Chunk(&H3D3D, Triangle("one"), Triangle("two"))))
+        RunProgram(LoadModelFrom(model))
+        Assert.Equal(6, Mesh.Vertices.Count)
+        Assert.Equal({3, 4, 5}, Mesh.Faces(1))
+        Assert.Equal(Globals.GetTex("Texture"), Mesh.GetTexture(0))
+        Assert.Equal(New TV_3DVECTOR(0, 0, 15), Mesh.Position)
+    End Sub
+
+    <Fact>
+    Public Sub LoadModelOfAFileThatIsNotA3dsKeepsTheMesh()
+        RunProgram(LoadModelFrom(Path.GetFullPath("textures/masterchief.dds")))
+        Assert.Equal(4, Mesh.Vertices.Count)
+        Assert.Contains("masterchief.dds failed: not a 3DS file", DebugLog())
+    End Sub
+
+    <Fact>
+    Public Sub WireframeTogglesTheRenderModeAndTheLabel()
+        Dim seen As New List(Of String)
+        RunProgram(Sub() Main.WireframeToolStripMenuItem.PerformClick(), Sub() seen.Add(Scene.RenderMode.ToString() & ", " & Main.lblrendertype.Text),
+                   Sub() Main.WireframeToolStripMenuItem.PerformClick(), Sub() seen.Add(Scene.RenderMode.ToString() & ", " & Main.lblrendertype.Text))
+        Assert.Equal({"TV_WIREFRAME, Render mode: Wireframe", "TV_SOLID, Render mode: Solid"}, seen)
+    End Sub
+
+    <Fact>
+    Public Sub SphereMappingFollowsTheCheckMark()
+        Dim seen As New List(Of Boolean)
+        RunProgram(Sub() Main.SphereMappingToolStripMenuItem.PerformClick(), Sub() seen.Add(Mesh.SphereMapping),
+                   Sub() Main.SphereMappingToolStripMenuItem.PerformClick(), Sub() seen.Add(Mesh.SphereMapping))
+        Assert.Equal({True, False}, seen)
+    End Sub
+
+    <Fact>
+    Public Sub WithControlsOffTheModelHoldsItsPose()
+        Dim turns As New List(Of Single), settings As New List(Of Boolean)
+        Dim look = Sub()
+                       turns.Add(Mesh.Rotation.y)
+                       settings.Add(Global.Construct_Skinning_Utility.My.Settings.EnableControls)
+                   End Sub
+        RunProgram(Sub() Main.EnableControlsToolStripMenuItem.PerformClick(), look, look,
+                   Sub() Main.EnableControlsToolStripMenuItem.PerformClick(), look)
+        Assert.Equal({False, False, True}, settings)
+        Assert.Equal(turns(0), turns(1))
+        Assert.True(turns(2) > turns(1))
+    End Sub
+
+    <Fact>
+    Public Sub KeysAndMouseMoveTheModelThatSpinsWithTheRightButtonUp()
+        Dim poses As New List(Of TV_3DVECTOR), turns As New List(Of TV_3DVECTOR)
+        Dim look = Sub()
+                       poses.Add(Mesh.Position)
+                       turns.Add(Mesh.Rotation)
+                   End Sub
+        RunProgram(Sub() Cursor.Position = Main.PointToScreen(New Point(300, 300)), look,
+                   Input("key Up"), look, Input("key KP_Add"), look, Input("click 4"), look,
+                   Input("mousedown 3"), Input("mousemove_relative 0 30"), look, Input("mouseup 3"),
+                   Input("mousedown 2"), Input("mousemove_relative 30 0"), look, Input("mouseup 2"))
+        Assert.True(poses(1).y > poses(0).y)
+        Assert.True(turns(1).y > turns(0).y)
+        Assert.True(poses(2).z < poses(1).z)
+        Assert.Equal(poses(2).z - 2.4, poses(3).z, 3)
+        Assert.True(turns(4).x < turns(3).x)
+        Assert.True(poses(5).x > poses(4).x)
     End Sub
 End Class
