@@ -414,6 +414,10 @@ Namespace TrueVision3D
                 Case &H100 ' key down
                     KeysDown.Add(m.WParam.ToInt32())
                     KeysHit.Add(m.WParam.ToInt32())
+                    ' Mono's Application.DoEvents, which the render loop pumps messages with, skips the
+                    ' shortcut keys (Ctrl+W and the like); they are handed to the control's own check here.
+                    Dim target = Control.FromChildHandle(m.HWnd)
+                    If target IsNot Nothing AndAlso target.PreProcessMessage(m) Then Return True
                 Case &H101 ' key up
                     KeysDown.Remove(m.WParam.ToInt32())
                 Case &H20A ' wheel: the high word of the low 32 bits is the signed turn, 120 a notch
