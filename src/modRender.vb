@@ -157,9 +157,8 @@ Module modRender
                     sngPositionZ = sngPositionZ - (TV.TimeElapsed() / 100)
                 End If
 
-                ' The wheel reading persists across passes. The old value is saved before
-                ' GetMouseState overwrites it, and the first pass compares against 0.
-                lngOldPosition = lngMouseZ
+                ' The wheel reading is the turn since the last pass, so it is compared against 0.
+                lngOldPosition = 0
 
                 InputEngine.GetMouseState(lngMouseX, lngMouseY, intMouseRightBut, intMouseMiddleBut, intMouseLeftBut, lngMouseZ)
 

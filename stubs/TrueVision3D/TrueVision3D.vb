@@ -402,7 +402,7 @@ Namespace TrueVision3D
     Public Class TVInputEngine
         Implements IMessageFilter
         Private ReadOnly KeysDown As New HashSet(Of Integer), KeysHit As New HashSet(Of Integer)
-        Private WheelPosition As Integer
+        Private WheelTurn As Integer
         Private LastMouse As Point = Control.MousePosition
 
         Public Sub New()
@@ -421,7 +421,7 @@ Namespace TrueVision3D
                 Case &H101 ' key up
                     KeysDown.Remove(m.WParam.ToInt32())
                 Case &H20A ' wheel: the high word of the low 32 bits is the signed turn, 120 a notch
-                    WheelPosition += CInt((m.WParam.ToInt64() << 32) >> 48)
+                    WheelTurn += CInt((m.WParam.ToInt64() << 32) >> 48)
             End Select
             Return False
         End Function
@@ -431,7 +431,7 @@ Namespace TrueVision3D
             Return KeysHit.Remove(key) Or KeysDown.Contains(key)
         End Function
 
-        ''' <summary>The pointer's movement since the last call, each button non-zero while held, and the wheel's position.</summary>
+        ''' <summary>The pointer's movement since the last call, each button non-zero while held, and the wheel's turn since the last call.</summary>
         Public Sub GetMouseState(ByRef x As Integer, ByRef y As Integer, ByRef right As Short, ByRef middle As Short, ByRef left As Short, ByRef wheel As Integer)
             Dim now = Control.MousePosition
             x = now.X - LastMouse.X
@@ -440,7 +440,8 @@ Namespace TrueVision3D
             right = If((Control.MouseButtons And MouseButtons.Right) <> 0, 1S, 0S)
             middle = If((Control.MouseButtons And MouseButtons.Middle) <> 0, 1S, 0S)
             left = If((Control.MouseButtons And MouseButtons.Left) <> 0, 1S, 0S)
-            wheel = WheelPosition
+            wheel = WheelTurn
+            WheelTurn = 0
         End Sub
     End Class
 End Namespace
