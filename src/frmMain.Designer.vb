@@ -148,7 +148,7 @@ Partial Class frmMain
         '
         Me.EnableControlsToolStripMenuItem.Checked = My.MySettings.Default.EnableControls
         Me.EnableControlsToolStripMenuItem.CheckOnClick = True
-        Me.EnableControlsToolStripMenuItem.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.EnableControlsToolStripMenuItem.CheckState = If(My.MySettings.Default.EnableControls, System.Windows.Forms.CheckState.Checked, System.Windows.Forms.CheckState.Unchecked)
         Me.EnableControlsToolStripMenuItem.Name = "EnableControlsToolStripMenuItem"
         Me.EnableControlsToolStripMenuItem.ShortcutKeyDisplayString = "Ctrl+E"
         Me.EnableControlsToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.E), System.Windows.Forms.Keys)

@@ -191,12 +191,16 @@ Public Class ProgramTests
         Dim look = Sub()
                        turns.Add(Mesh.Rotation.y)
                        settings.Add(Global.Construct_Skinning_Utility.My.Settings.EnableControls)
+                       settings.Add(Main.EnableControlsToolStripMenuItem.Checked)
                    End Sub
-        RunProgram(Sub() Main.EnableControlsToolStripMenuItem.PerformClick(), look, look,
-                   Sub() Main.EnableControlsToolStripMenuItem.PerformClick(), look)
-        Assert.Equal({False, False, True}, settings)
-        Assert.Equal(turns(0), turns(1))
-        Assert.True(turns(2) > turns(1))
+        ' The program starts with controls off as saved, then they are switched on and off again.
+        Global.Construct_Skinning_Utility.My.Settings.EnableControls = False
+        RunProgram(look, Sub() Main.EnableControlsToolStripMenuItem.PerformClick(), look,
+                   Sub() Main.EnableControlsToolStripMenuItem.PerformClick(), look, look)
+        Global.Construct_Skinning_Utility.My.Settings.EnableControls = True
+        Assert.Equal({False, False, True, True, False, False, False, False}, settings)
+        Assert.True(turns(1) > turns(0))
+        Assert.Equal(turns(2), turns(3))
     End Sub
 
     <Fact>
