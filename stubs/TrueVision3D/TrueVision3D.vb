@@ -1,7 +1,8 @@
 ' Stand-in for the TrueVision3D engine, a Windows DirectX engine that can't be had here. It draws
-' nothing: it keeps the state that a renderer would draw, and does the file work (textures, 3DS
-' meshes, the debug log), the frame timing and the input for real. It holds only what the program
-' calls.
+' nothing: it keeps the state that a renderer would draw (render mode, the mesh, its pose and
+' textures), takes the other drawing settings without keeping them, and does the file work
+' (textures, 3DS meshes, the debug log), the frame timing and the input for real. It holds only
+' what the program calls.
 Namespace TrueVision3D
 
     Public Enum CONST_TV_ANGLE
@@ -58,10 +59,7 @@ Namespace TrueVision3D
     Public Class TVEngine
         Public Console As Boolean
         Private Window As Integer
-        Private AngleSystem As CONST_TV_ANGLE
-        Private VSync, Shaders, Antialiasing As Boolean
-        Private WatermarkPlace As CONST_TV_WATERMARKPLACE
-        Private WatermarkAlpha As Single
+        Private VSync As Boolean
         Private ReadOnly Clock As Stopwatch = Stopwatch.StartNew()
         Private ReadOnly Frames As New Queue(Of Double)
         Private LastFrame, Elapsed As Double
@@ -71,7 +69,6 @@ Namespace TrueVision3D
         End Sub
 
         Public Sub SetAngleSystem(ByVal system As CONST_TV_ANGLE)
-            AngleSystem = system
         End Sub
 
         ''' <summary>Each run starts the log anew.</summary>
@@ -90,16 +87,12 @@ Namespace TrueVision3D
         End Sub
 
         Public Sub EnableShaders(ByVal enable As Boolean)
-            Shaders = enable
         End Sub
 
         Public Sub EnableAntialising(ByVal enable As Boolean)
-            Antialiasing = enable
         End Sub
 
         Public Sub SetWatermarkParameters(ByVal place As CONST_TV_WATERMARKPLACE, ByVal alpha As Single)
-            WatermarkPlace = place
-            WatermarkAlpha = alpha
         End Sub
 
         ''' <summary>Starts a frame; there is nothing to clear, as nothing is drawn.</summary>
@@ -143,30 +136,20 @@ Namespace TrueVision3D
     Public Class TVScene
         Public RenderMode As CONST_TV_RENDERMODE
         Private ReadOnly Camera As New TVCamera
-        Private SpecularLighting As Boolean
-        Private Background As Color
-        Private ShadeMode As CONST_TV_SHADEMODE
-        Private TextureFilter As CONST_TV_TEXTUREFILTER
-        Private CubicMapSize As Integer
 
         Public Sub SetSpecularLightning(ByVal enable As Boolean)
-            SpecularLighting = enable
         End Sub
 
         Public Sub SetSceneBackGround(ByVal red As Single, ByVal green As Single, ByVal blue As Single)
-            Background = Color.FromArgb(CInt(red * 255), CInt(green * 255), CInt(blue * 255))
         End Sub
 
         Public Sub SetShadeMode(ByVal mode As CONST_TV_SHADEMODE)
-            ShadeMode = mode
         End Sub
 
         Public Sub SetTextureFilter(ByVal filter As CONST_TV_TEXTUREFILTER)
-            TextureFilter = filter
         End Sub
 
         Public Sub CreateCubicEnvironmentMap(ByVal size As Integer)
-            CubicMapSize = size
         End Sub
 
         Public Sub SetRenderMode(ByVal mode As CONST_TV_RENDERMODE)
