@@ -170,11 +170,12 @@ Namespace TrueVision3D
     End Class
 
     Public Class TVLightEngine
-        Private ReadOnly Lights As New List(Of Object())
+        Private LightCount As Integer
 
+        ''' <summary>Returns the new light's index; nothing is lit, as nothing is drawn.</summary>
         Public Function CreateQuickPointLight(ByVal position As TV_3DVECTOR, ByVal red As Single, ByVal green As Single, ByVal blue As Single, ByVal range As Single) As Integer
-            Lights.Add(New Object() {position, red, green, blue, range})
-            Return Lights.Count - 1
+            LightCount += 1
+            Return LightCount - 1
         End Function
     End Class
 
